@@ -15,7 +15,7 @@ Module Module1
     ''' Per-user data folder under Documents. It ends in a backslash, so subfolder and file names
     ''' are appended directly.
     ''' </summary>
-    Private WorkDir As String = Microsoft.VisualBasic.FileIO.SpecialDirectories.MyDocuments & "\Kaminfeuer Comprehensive Edition 5\"
+    Friend WorkDir As String = Microsoft.VisualBasic.FileIO.SpecialDirectories.MyDocuments & "\Kaminfeuer Comprehensive Edition 5\"
 
     ''' <summary>
     ''' Heartbeat state for /weathergen. 0 means the main program was found at the last check; 1
