@@ -13,8 +13,17 @@ Public Class ExtTests
         Directory.CreateDirectory(Path.Combine(DataDir, "App"))
         Directory.CreateDirectory(Prog)
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Kaminfeuer5_Ext.exe"), Ext)
+        File.Copy(Process.GetCurrentProcess().MainModule.FileName, Path.ChangeExtension(Ext, Nothing))
         File.Delete(SoundLog)
     End Sub
+
+    ''' <summary>
+    ''' Starts Kaminfeuer5_Ext.exe. Mono names another mono process after its runtime's file, so the
+    ''' program runs on a copy of the runtime named Kaminfeuer5_Ext, for /ext to find its own instances.
+    ''' </summary>
+    Private Shared Function Start(switch As String, Optional soundLog As String = "/dev/null") As Process
+        Return Run(Ext, switch, soundLog, Path.ChangeExtension(Ext, Nothing))
+    End Function
 
     ''' <summary>
     ''' A WAV clip whose samples all have the given value, so the sound log tells which clip played;
@@ -41,7 +50,7 @@ Public Class ExtTests
 
     ''' <summary>Runs a switch to its end (at most the given seconds) and returns what it played.</summary>
     Private Shared Function Play(switch As String, seconds As Integer) As String
-        Assert.True(Run(Ext, switch, SoundLog).WaitForExit(seconds * 1000), switch & " did not end")
+        Assert.True(Start(switch, SoundLog).WaitForExit(seconds * 1000), switch & " did not end")
         Return Played()
     End Function
 
@@ -55,7 +64,7 @@ Public Class ExtTests
     Sub WatchMovesDownloadedExtensionsUntilTheMainProgramRuns()
         Dim downloads = Home & "Downloads"
         Directory.CreateDirectory(downloads)
-        Dim watch = Run(Ext, "/ext_listen")
+        Dim watch = Start("/ext_listen")
         Threading.Thread.Sleep(3000)
         File.WriteAllText(Path.Combine(downloads, "A.Kaminfeuer5"), "a")
         File.WriteAllText(Path.Combine(downloads, "notes.txt"), "t")
@@ -76,12 +85,12 @@ Public Class ExtTests
     <Fact>
     Sub ExtOpensTheExtensionPageOfItsSettingsAndRunsOnce()
         Directory.CreateDirectory(Home & "Downloads")
-        Dim first = Run(Ext, "/ext")
+        Dim first = Start("/ext")
         Try
             Assert.Equal({"http://goto.brisario.com/080.html"}, Explorer())
             SaveSetting(App, "Boot", "Language", "EN")
             File.WriteAllText(Path.Combine(DataDir, "Environments", "Alternativ_4.Kaminfeuer5"), "")
-            Assert.True(Run(Ext, "/ext").WaitForExit(10000))
+            Assert.True(Start("/ext").WaitForExit(10000))
             Assert.Equal("http://goto.brisario.com/122.html", Explorer(2).Last())
             Assert.False(first.HasExited)
         Finally
@@ -91,10 +100,10 @@ Public Class ExtTests
 
     <Fact>
     Sub DocAndWprodOpenTheirPages()
-        Assert.True(Run(Ext, "/doc").WaitForExit(10000))
+        Assert.True(Start("/doc").WaitForExit(10000))
         SaveSetting(App, "Boot", "Language", "EN")
-        Assert.True(Run(Ext, "/doc").WaitForExit(10000))
-        Assert.True(Run(Ext, "/wprod").WaitForExit(10000))
+        Assert.True(Start("/doc").WaitForExit(10000))
+        Assert.True(Start("/wprod").WaitForExit(10000))
         Assert.Equal({"https://www.brisario.com/support/kaminfeuer5_manual.php?os=windows&lang=de",
                       "https://www.brisario.com/support/kaminfeuer5_manual.php?os=windows&lang=en",
                       "https://www.brisario.com/weitereprodukte/"}, Explorer(3))
@@ -123,12 +132,12 @@ Public Class ExtTests
             End Sub)
         Try
             SaveSetting(App, "Temporary", "News_URL", "http://127.0.0.1:" & port & "/news")
-            Assert.True(Run(Ext, "/get_news").WaitForExit(30000))
+            Assert.True(Start("/get_news").WaitForExit(30000))
             Assert.Equal("<rss>feed</rss>", File.ReadAllText(Path.Combine(DataDir, "Cache", "~rssfeed.tmp")))
             Assert.Equal("1", Setting("Temporary", "News_Wait"))
             Assert.Equal("", Setting("Temporary", "News_URL"))
             SaveSetting(App, "Temporary", "News_URL", "http://127.0.0.1:" & port & "/feed")
-            Assert.True(Run(Ext, "/get_robots").WaitForExit(30000))
+            Assert.True(Start("/get_robots").WaitForExit(30000))
             Assert.Equal("<rss>feed</rss>", File.ReadAllText(Path.Combine(DataDir, "Cache", "~rssfeedr.tmp")))
         Finally
             server.Stop()
@@ -137,7 +146,7 @@ Public Class ExtTests
 
     <Fact>
     Sub NoNewsUrlDownloadsNothing()
-        Assert.True(Run(Ext, "/get_news").WaitForExit(10000))
+        Assert.True(Start("/get_news").WaitForExit(10000))
         Assert.Empty(Directory.GetFiles(Path.Combine(DataDir, "Cache")))
         Assert.Equal("", Setting("Temporary", "News_Wait"))
     End Sub
@@ -158,7 +167,7 @@ Public Class ExtTests
         Next
         File.WriteAllLines(Path.Combine(Prog, "Kaminfeuer5.additional"), {"# options", "DontStopThunder = 1"})
         SaveSetting(App, "Temporary", "Quit_ext", "1")
-        Dim thunder = Run(Ext, "/thunder", SoundLog)
+        Dim thunder = Start("/thunder", SoundLog)
         Assert.False(thunder.WaitForExit(4000))
         thunder.Kill()
     End Sub
@@ -195,7 +204,7 @@ Public Class ExtTests
         DeleteSetting(App, "Temporary", "Quit_ext")
         File.Delete(SoundLog)
         Dim main = MainProgram()
-        Dim weather = Run(Ext, "/weathergen", SoundLog)
+        Dim weather = Start("/weathergen", SoundLog)
         Assert.True(WaitUntil(Function() Played().Contains("R"), 5), "R " & Played())
         SaveSetting(App, "Settings", "Weather", "4")
         SaveSetting(App, "Temporary", "W_Break", "1")
@@ -211,7 +220,7 @@ Public Class ExtTests
         For n = 1 To 5
             Clip(Prog, "m000" & n, ChrW(76 + n))
         Next
-        Dim runs = cues.Select(Function(c) Run(Ext, c, SoundLog & c.Substring(1))).ToArray()
+        Dim runs = cues.Select(Function(c) Start(c, SoundLog & c.Substring(1))).ToArray()
         Assert.All(runs, Sub(r) Assert.True(r.WaitForExit(15000)))
         Assert.Equal({"M", "N", "O", "P", "Q"}, cues.Select(Function(c) Played(SoundLog & c.Substring(1))))
         SaveSetting(App, "Settings", "Weather", "0")

@@ -37,9 +37,9 @@ Public Module Host
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Microsoft\NET Framework Setup", False)
     End Sub
 
-    ''' <summary>Starts a program with mono; its sounds go to soundLog (SOUND_LOG of stubs/asoundrc).</summary>
-    Public Function Run(exe As String, args As String, Optional soundLog As String = "/dev/null") As Process
-        Dim info As New ProcessStartInfo("mono", """" & exe & """ " & args) With {.UseShellExecute = False}
+    ''' <summary>Starts a program with mono (or the given copy of it); its sounds go to soundLog (SOUND_LOG of stubs/asoundrc).</summary>
+    Public Function Run(exe As String, args As String, Optional soundLog As String = "/dev/null", Optional runtime As String = "mono") As Process
+        Dim info As New ProcessStartInfo(runtime, """" & exe & """ " & args) With {.UseShellExecute = False}
         info.EnvironmentVariables("SOUND_LOG") = soundLog
         Return Process.Start(info)
     End Function
