@@ -41,6 +41,13 @@ Public Class ExtTests
         End Using
     End Sub
 
+    ''' <summary>Clips name1 to name{count} in the program folder, of the values first, first + 1 and so on.</summary>
+    Private Shared Sub Clips(name As String, count As Integer, first As Char)
+        For n = 1 To count
+            Clip(Prog, name & n, ChrW(AscW(first) + n - 1))
+        Next
+    End Sub
+
     ''' <summary>The distinct sample values in a sound log, as characters ("" when nothing played).</summary>
     Private Shared Function Played(Optional log As String = Nothing) As String
         log = If(log, SoundLog)
@@ -153,18 +160,14 @@ Public Class ExtTests
 
     <Fact>
     Sub ThunderPlaysOneOfItsClipsUntilQuit()
-        For n = 1 To 7
-            Clip(Prog, "t000" & n, ChrW(64 + n))
-        Next
+        Clips("t000", 7, "A"c)
         SaveSetting(App, "Temporary", "Quit_ext", "1")
         Assert.Contains(Play("/thunder", 3), {"A", "B", "C", "D", "E", "F", "G"})
     End Sub
 
     <Fact>
     Sub DontStopThunderPlaysOnAfterQuit()
-        For n = 1 To 7
-            Clip(Prog, "t000" & n, ChrW(64 + n))
-        Next
+        Clips("t000", 7, "A"c)
         File.WriteAllLines(Path.Combine(Prog, "Kaminfeuer5.additional"), {"# options", "DontStopThunder = 1"})
         SaveSetting(App, "Temporary", "Quit_ext", "1")
         Dim thunder = Start("/thunder", SoundLog)
@@ -174,9 +177,7 @@ Public Class ExtTests
 
     <Fact>
     Sub WindshearPlaysOneOfItsClipsButNotInAStormBreak()
-        For n = 1 To 3
-            Clip(Prog, "w000" & n, ChrW(71 + n))
-        Next
+        Clips("w000", 3, "H"c)
         SaveSetting(App, "Temporary", "Quit_ext", "1")
         Assert.Contains(Play("/windshear", 3), {"H", "I", "J"})
         File.Delete(SoundLog)
@@ -217,9 +218,7 @@ Public Class ExtTests
     <Fact>
     Sub UiCuesPlayTheirClipsUnlessWeatherIsOff()
         Dim cues = {"/menusnd", "/go_online", "/leave_online", "/menusnd2", "/wpsnd"}
-        For n = 1 To 5
-            Clip(Prog, "m000" & n, ChrW(76 + n))
-        Next
+        Clips("m000", 5, "M"c)
         Dim runs = cues.Select(Function(c) Start(c, SoundLog & c.Substring(1))).ToArray()
         Assert.All(runs, Sub(r) Assert.True(r.WaitForExit(15000)))
         Assert.Equal({"M", "N", "O", "P", "Q"}, cues.Select(Function(c) Played(SoundLog & c.Substring(1))))

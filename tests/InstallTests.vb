@@ -14,12 +14,18 @@ Public Class InstallTests
         Wizard.StopAll()
     End Sub
 
-    ''' <summary>Takes a fresh install from the language choice to the finish page.</summary>
-    Private Shared Function Install(Optional english As Boolean = True, Optional culture As String = "de-DE") As Wizard
-        Dim w = Wizard.Start(SetupDir, culture)
+    ''' <summary>Starts a fresh install and chooses the language on Form2.</summary>
+    Private Shared Function Choose(english As Boolean, Optional folder As String = Nothing, Optional culture As String = "de-DE") As Wizard
+        Dim w = Wizard.Start(If(folder, SetupDir), culture)
         If culture.EndsWith("US") Then Assert.StartsWith("This application is not available in the USA and Canada.", w.Answer(DialogResult.OK))
         w.WaitFor("Form2")
         w.Click("Form2", If(english, "Button2", "Button1"))
+        Return w
+    End Function
+
+    ''' <summary>Takes a fresh install from the language choice to the finish page.</summary>
+    Private Shared Function Install(Optional english As Boolean = True, Optional culture As String = "de-DE") As Wizard
+        Dim w = Choose(english, culture:=culture)
         w.WaitFor("Form1", "Step0")
         w.Click("Form1", "Button2")
         w.WaitFor("Form1", "Step1")
@@ -39,9 +45,7 @@ Public Class InstallTests
 
     <Fact>
     Sub FreshInstallUnpacksThePackageAndFinishes()
-        Dim w = Wizard.Start(SetupDir)
-        w.WaitFor("Form2")
-        w.Click("Form2", "Button2")
+        Dim w = Choose(english:=True)
         w.WaitFor("Form1", "Label10", "Text", "Welcome to ""Kaminfeuer Comprehensive Edition 5"" Setup.")
         w.Click("Form1", "Button2")
         w.WaitFor("Form1", "Step1")
@@ -144,16 +148,12 @@ Public Class InstallTests
         Dim bytes = File.ReadAllBytes(package)
         bytes(1) = AscW("X")
         File.WriteAllBytes(package, bytes)
-        Dim w = Wizard.Start(folder)
-        w.WaitFor("Form2")
-        w.Click("Form2", "Button2")
+        Dim w = Choose(True, folder)
         Assert.Equal("The installation package is damaged. Setup will be aborted.", w.Answer(DialogResult.OK))
         w.WaitForEnd()
         File.Copy(Path.Combine(SetupDir, "Kaminfeuer5_package"), package, True)
         File.WriteAllText(Path.Combine(folder, "EULA_DE.rtf"), "{\rtf1 short}")
-        w = Wizard.Start(folder)
-        w.WaitFor("Form2")
-        w.Click("Form2", "Button2")
+        w = Choose(True, folder)
         w.WaitFor("Form1", "Step0")
         w.Click("Form1", "Button2")
         Assert.Equal("The installation package is damaged. Setup will be aborted.", w.Answer(DialogResult.OK))
@@ -163,9 +163,7 @@ Public Class InstallTests
 
     <Fact>
     Sub CancelIsAskedBeforeUnpackingAndRefusedFromThenOn()
-        Dim w = Wizard.Start(SetupDir)
-        w.WaitFor("Form2")
-        w.Click("Form2", "Button2")
+        Dim w = Choose(english:=True)
         w.WaitFor("Form1", "Step0")
         w.Raise("Form1", "Panel2", "MouseDown", "MouseEventArgs", MouseButtons.Left, 1, 5, 5, 0)
         Assert.Equal("Do you really want to abort the installation?", w.Answer(DialogResult.No))
@@ -183,9 +181,7 @@ Public Class InstallTests
         w.WaitFor("Form1", "CheckBox2")
         Finish(w)
         Clean()
-        w = Wizard.Start(SetupDir)
-        w.WaitFor("Form2")
-        w.Click("Form2", "Button2")
+        w = Choose(english:=True)
         w.WaitFor("Form1", "Step0")
         w.Click("Form1", "Button1")
         w.Answer(DialogResult.Yes)
@@ -197,9 +193,7 @@ Public Class InstallTests
     Sub RefusesBesideVersion6AndNotesTheUsOrCanadaRegion()
         Directory.CreateDirectory(Path.Combine(Home, "Kaminfeuer Comprehensive Edition 6", "App"))
         File.WriteAllText(Path.Combine(Home, "Kaminfeuer Comprehensive Edition 6", "App", "Kaminfeuer6.exe"), "")
-        Dim w = Wizard.Start(SetupDir)
-        w.WaitFor("Form2")
-        w.Click("Form2", "Button2")
+        Dim w = Choose(english:=True)
         Assert.Equal("Version 6 is already installed. You need to uninstall it first to continue.", w.Answer(DialogResult.OK))
         w.WaitForEnd()
         Assert.False(Directory.Exists(DataDir))
@@ -210,9 +204,7 @@ Public Class InstallTests
 
     <Fact>
     Sub LinksHandOnTheirPagesAndTheEnglishOffsetsLoadTheGermanLicence()
-        Dim w = Wizard.Start(SetupDir)
-        w.WaitFor("Form2")
-        w.Click("Form2", "Button1")
+        Dim w = Choose(english:=False)
         w.WaitFor("Form1", "Step0")
         w.Raise("Form1", "LinkLabel4", "LinkClicked", "LinkLabelLinkClickedEventArgs", Nothing, MouseButtons.Left)
         Assert.Equal({"https://www.vendor.example/datenschutz.php"}, Explorer())
@@ -220,9 +212,7 @@ Public Class InstallTests
         w.Answer(DialogResult.Yes)
         w.WaitForEnd()
         File.Delete(ExplorerLog)
-        w = Wizard.Start(SetupDir)
-        w.WaitFor("Form2")
-        w.Click("Form2", "Button2")
+        w = Choose(english:=True)
         w.WaitFor("Form1", "Step0")
         w.Raise("Form1", "LinkLabel4", "LinkClicked", "LinkLabelLinkClickedEventArgs", Nothing, MouseButtons.Left)
         w.Click("Form1", "Button2")

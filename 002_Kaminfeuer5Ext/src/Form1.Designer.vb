@@ -31,7 +31,6 @@ Partial Class Form1
         'FileSystemWatcher1
         '
         Me.FileSystemWatcher1.Filter = "*.Kaminfeuer5"
-        Me.FileSystemWatcher1.NotifyFilter = CType((System.IO.NotifyFilters.FileName Or System.IO.NotifyFilters.LastWrite), System.IO.NotifyFilters)
         '
         'Form1
         '
