@@ -51,6 +51,13 @@ Public Module Host
         Return If(File.Exists(ExplorerLog), File.ReadAllLines(ExplorerLog), {})
     End Function
 
+    Public Function Setting(section As String, key As String) As String
+        Return GetSetting(App, section, key, "")
+    End Function
+End Module
+
+''' <summary>Apart from Host, whose folders setup's own domain cannot work out.</summary>
+Public Module Polling
     Public Function WaitUntil(condition As Func(Of Boolean), seconds As Double) As Boolean
         Dim deadline = Now.AddSeconds(seconds)
         Do Until condition()
@@ -58,9 +65,5 @@ Public Module Host
             Threading.Thread.Sleep(100)
         Loop
         Return True
-    End Function
-
-    Public Function Setting(section As String, key As String) As String
-        Return GetSetting(App, section, key, "")
     End Function
 End Module

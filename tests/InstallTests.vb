@@ -92,6 +92,7 @@ Public Class InstallTests
     Sub UpdateFrom52KeepsSettingsAndShowsWhatIsNew()
         Finish(Install(english:=False))
         Assert.Equal("DE", Setting("Boot", "Language"))
+        Assert.Equal({Complete}, Explorer())
         File.Delete(ExplorerLog)
         Dim record = File.ReadAllBytes(Path.Combine(AppDir, "Kaminfeuer5.pa"))
         SaveSetting(App, "Boot", "Version", "5.2.0.1")

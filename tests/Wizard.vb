@@ -39,7 +39,7 @@ Public Class Wizard
         If program.IsAlive AndAlso Application.OpenForms.Count > 0 Then
             Dim f = Application.OpenForms(0)
             f.BeginInvoke(New Action(AddressOf Application.Exit))
-            If WaitFor("MessageBox", 5) Then Answer(DialogResult.Yes)
+            If WaitUntil(Function() IsOpen("MessageBox"), 5) Then Answer(DialogResult.Yes)
         End If
         Return program.Join(10000)
     End Function
@@ -62,21 +62,10 @@ Public Class Wizard
 
     ''' <summary>Waits up to 30 s for a form, and if a control is named, for its property's value.</summary>
     Public Sub WaitFor(formName As String, Optional control As String = Nothing, Optional prop As String = "Visible", Optional value As Object = True)
-        Dim deadline = Now.AddSeconds(30)
-        Do Until IsOpen(formName) AndAlso (control Is Nothing OrElse Equals(GetValue(formName, control, prop), value))
-            If Now > deadline Then Throw New TimeoutException(formName & " " & control & "." & prop & " is not " & CStr(value))
-            Threading.Thread.Sleep(100)
-        Loop
+        If Not WaitUntil(Function() IsOpen(formName) AndAlso (control Is Nothing OrElse Equals(GetValue(formName, control, prop), value)), 30) Then
+            Throw New TimeoutException(formName & " " & control & "." & prop & " is not " & CStr(value))
+        End If
     End Sub
-
-    Private Function WaitFor(formName As String, seconds As Integer) As Boolean
-        Dim deadline = Now.AddSeconds(seconds)
-        Do Until IsOpen(formName)
-            If Now > deadline Then Return False
-            Threading.Thread.Sleep(100)
-        Loop
-        Return True
-    End Function
 
     Public Sub WaitForEnd()
         If Not program.Join(30000) Then Throw New TimeoutException("setup still runs")

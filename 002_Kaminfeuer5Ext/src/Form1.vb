@@ -9,8 +9,9 @@ Public Class Form1
     ''' A finished download (a new file, or a browser's temporary file renamed to its final name) of
     ''' an extension file is moved into the data folder's Environments, replacing an older copy.
     ''' </summary>
-    Private Sub FileSystemWatcher1_Changed(sender As Object, e As FileSystemEventArgs) Handles FileSystemWatcher1.Created, FileSystemWatcher1.Renamed
+    Private Sub FileSystemWatcher1_Created(sender As Object, e As FileSystemEventArgs) Handles FileSystemWatcher1.Created, FileSystemWatcher1.Renamed
         On Error Resume Next
+        ' Some watchers report the whole path in e.Name; only the file name is kept.
         Dim name As String = Path.GetFileName(e.Name)
         If LCase(Path.GetExtension(name)) <> ".kaminfeuer5" Then Exit Sub
         My.Computer.FileSystem.MoveFile(FileSystemWatcher1.Path & name, WorkDir & "Environments\" & name, True)
