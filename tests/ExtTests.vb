@@ -41,10 +41,10 @@ Public Class ExtTests
         End Using
     End Sub
 
-    ''' <summary>Clips name1 to name{count} in the program folder, of the values first, first + 1 and so on.</summary>
-    Private Shared Sub Clips(name As String, count As Integer, first As Char)
-        For n = 1 To count
-            Clip(Prog, name & n, ChrW(AscW(first) + n - 1))
+    ''' <summary>Clips prefix0001 and so on, numbers first to last, of the values value, value + 1 and so on.</summary>
+    Private Shared Sub Clips(folder As String, prefix As String, first As Integer, last As Integer, value As Char)
+        For n = first To last
+            Clip(folder, prefix & n.ToString("0000"), ChrW(AscW(value) + n - first))
         Next
     End Sub
 
@@ -160,14 +160,17 @@ Public Class ExtTests
 
     <Fact>
     Sub ThunderPlaysOneOfItsClipsUntilQuit()
-        Clips("t000", 7, "A"c)
+        Clips(Prog, "t", 1, 7, "A"c)
         SaveSetting(App, "Temporary", "Quit_ext", "1")
         Assert.Contains(Play("/thunder", 3), {"A", "B", "C", "D", "E", "F", "G"})
+        ' With App\t0008 there, clips 8 to 14 come from App\: within a few runs one of them plays.
+        Clips(Path.Combine(DataDir, "App"), "t", 8, 14, "H"c)
+        Assert.True(Enumerable.Range(1, 10).Any(Function(run) {"H", "I", "J", "K", "L", "M", "N"}.Contains(Play("/thunder", 3))))
     End Sub
 
     <Fact>
     Sub DontStopThunderPlaysOnAfterQuit()
-        Clips("t000", 7, "A"c)
+        Clips(Prog, "t", 1, 7, "A"c)
         File.WriteAllLines(Path.Combine(Prog, "Kaminfeuer5.additional"), {"# options", "DontStopThunder = 1"})
         SaveSetting(App, "Temporary", "Quit_ext", "1")
         Dim thunder = Start("/thunder", SoundLog)
@@ -177,9 +180,11 @@ Public Class ExtTests
 
     <Fact>
     Sub WindshearPlaysOneOfItsClipsButNotInAStormBreak()
-        Clips("w000", 3, "H"c)
+        Clips(Prog, "w", 1, 3, "H"c)
         SaveSetting(App, "Temporary", "Quit_ext", "1")
         Assert.Contains(Play("/windshear", 3), {"H", "I", "J"})
+        Clips(Path.Combine(DataDir, "App"), "w", 4, 7, "K"c)
+        Assert.True(Enumerable.Range(1, 10).Any(Function(run) {"K", "L", "M", "N"}.Contains(Play("/windshear", 3))))
         File.Delete(SoundLog)
         SaveSetting(App, "Settings", "Weather", "4")
         SaveSetting(App, "Temporary", "W_Break", "1")
@@ -218,7 +223,7 @@ Public Class ExtTests
     <Fact>
     Sub UiCuesPlayTheirClipsUnlessWeatherIsOff()
         Dim cues = {"/menusnd", "/go_online", "/leave_online", "/menusnd2", "/wpsnd"}
-        Clips("m000", 5, "M"c)
+        Clips(Prog, "m", 1, 5, "M"c)
         Dim runs = cues.Select(Function(c) Start(c, SoundLog & c.Substring(1))).ToArray()
         Assert.All(runs, Sub(r) Assert.True(r.WaitForExit(15000)))
         Assert.Equal({"M", "N", "O", "P", "Q"}, cues.Select(Function(c) Played(SoundLog & c.Substring(1))))
