@@ -162,6 +162,7 @@ jump10:
                             End If
                         Next
                     End If
+                    response.Close()
                     ' No UI, a 15000 ms timeout, and any older file is overwritten.
                     My.Computer.Network.DownloadFile(url, My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\Kaminfeuer Comprehensive Edition 5\Cache\~rssfeedr.tmp", "", "", False, 15000, True)
                     ' News_Wait is set only after the download step, and the URL is then removed
@@ -191,6 +192,7 @@ jump20:
                             End If
                         Next
                     End If
+                    response.Close()
 
                     ' Same flow as /get_robots, but the result goes to a different cache file
                     ' name.

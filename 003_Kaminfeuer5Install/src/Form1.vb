@@ -169,6 +169,7 @@ Public Class Form1
             End If
             readyToQuit = 1
             Application.Exit()
+            Exit Sub
         End If
         ' Setup stops while version 6 is found in the documents folder.
         If System.IO.File.Exists(FileIO.SpecialDirectories.MyDocuments & "\Kaminfeuer Comprehensive Edition 6\App\Kaminfeuer6.exe") = True Then
@@ -481,14 +482,14 @@ Public Class Form1
                 fs.Read(filebufferX, 1, flen(q))
                 fso.Write(filebufferX, 1, flen(q))
                 fso.Close()
-                ' Under On Error Resume Next a failed create or write shows only through
+                ' Under On Error Resume Next a failed create or write shows through
                 ' Err.Number, which was cleared at the start of this entry.
                 If Err.Number > 0 Then dusemi = 1
 10:
-            End If
-            If FileLen(instDir & dn(q) & "$") = flen(q) Then
-            Else
-                dusemi = 1
+                ' A file that is short, or gone so that FileLen fails, counts as failed too.
+                If FileLen(targetPath) <> flen(q) Then
+                    dusemi = 1
+                End If
             End If
         Next
         fs.Close()
