@@ -154,12 +154,12 @@ Public Class Form1
             End If
         End If
         ' An OSVersion starting with 5.0, 5.1, 5.2 or 6.0 is refused.
-        Dim OK As Integer = 0
-        If Strings.Left(My.Computer.Info.OSVersion, 3) = "5.0" Then OK = 1
-        If Strings.Left(My.Computer.Info.OSVersion, 3) = "5.1" Then OK = 1
-        If Strings.Left(My.Computer.Info.OSVersion, 3) = "5.2" Then OK = 1
-        If Strings.Left(My.Computer.Info.OSVersion, 3) = "6.0" Then OK = 1
-        If OK = 1 Then
+        Dim unsupportedOS As Integer = 0
+        If Strings.Left(My.Computer.Info.OSVersion, 3) = "5.0" Then unsupportedOS = 1
+        If Strings.Left(My.Computer.Info.OSVersion, 3) = "5.1" Then unsupportedOS = 1
+        If Strings.Left(My.Computer.Info.OSVersion, 3) = "5.2" Then unsupportedOS = 1
+        If Strings.Left(My.Computer.Info.OSVersion, 3) = "6.0" Then unsupportedOS = 1
+        If unsupportedOS = 1 Then
             If lang.Text = "1" Then
                 Dim bye = MsgBox("""Kaminfeuer Comprehensive Edition 5"" cannot run on this operating system. Microsoft Windows 10/ 8.x or 7 (SP1) is required.", vbOKOnly + vbCritical, "Kaminfeuer Comprehensive Edition 5")
             Else
@@ -222,9 +222,9 @@ Public Class Form1
         ' Same header check as in Timer1_Tick, so a damaged package stops setup before any page is
         ' shown.
         FileOpen(1, My.Application.Info.DirectoryPath & "\Kaminfeuer5_package", OpenMode.Input)
-        Dim adummy As String = LineInput(1)
+        Dim headerLine1 As String = LineInput(1)
         FileClose(1)
-        If adummy <> "#Kaminfeuer Comprehensive Edition 5 - Package" Then
+        If headerLine1 <> "#Kaminfeuer Comprehensive Edition 5 - Package" Then
             If lang.Text = "1" Then
                 Dim cries = MsgBox("The installation package is damaged. Setup will be aborted.", vbOKOnly + vbCritical, Me.Text)
             Else
@@ -274,12 +274,12 @@ Public Class Form1
                     Shell("explorer """ + My.Application.Info.DirectoryPath + "\SetupA.exe""", vbNormalFocus, False)
                     ' Only differences of this seconds count are used; the fixed base just keeps
                     ' it a plain number.
-                    Dim foo As Double = (DateTime.UtcNow - New DateTime(2018, 1, 1, 0, 0, 0)).TotalSeconds
+                    Dim waitStart As Double = (DateTime.UtcNow - New DateTime(2018, 1, 1, 0, 0, 0)).TotalSeconds
                     Do
                         Application.DoEvents()
                         If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Add_done", 0) = 1 Then Exit Do
-                        If foo + 120 < (DateTime.UtcNow - New DateTime(2018, 1, 1, 0, 0, 0)).TotalSeconds Then Exit Do
-                        If foo + 3 < (DateTime.UtcNow - New DateTime(2018, 1, 1, 0, 0, 0)).TotalSeconds Then
+                        If waitStart + 120 < (DateTime.UtcNow - New DateTime(2018, 1, 1, 0, 0, 0)).TotalSeconds Then Exit Do
+                        If waitStart + 3 < (DateTime.UtcNow - New DateTime(2018, 1, 1, 0, 0, 0)).TotalSeconds Then
                             Panel2.Enabled = True
                             Panel2.BackgroundImage = closeEnabled.BackgroundImage
                             Button1.Enabled = True
@@ -392,12 +392,12 @@ Public Class Form1
         Timer1.Enabled = False
         Panel2.BackgroundImage = closeDisabled.Image
         Panel2.Enabled = False
-        Dim i As Object
+        Dim headerLength As Object
         FileOpen(1, My.Application.Info.DirectoryPath & "\Kaminfeuer5_package", OpenMode.Input)
-        Dim adummy As String = LineInput(1)
-        Dim bdummy As String
-        Dim cdummy As String
-        If adummy <> "#Kaminfeuer Comprehensive Edition 5 - Package" Then
+        Dim headerLine1 As String = LineInput(1)
+        Dim headerLine2 As String
+        Dim headerLine3 As String
+        If headerLine1 <> "#Kaminfeuer Comprehensive Edition 5 - Package" Then
             FileClose(1)
             Me.Cursor = Cursors.Arrow
             If lang.Text = "1" Then
@@ -410,23 +410,23 @@ Public Class Form1
             Application.Exit()
             Exit Sub
         End If
-        ' i counts the header bytes of the package: each line's length plus 2 for its CRLF, at one
-        ' byte per character. The 45-character first line adds 47.
-        i = Len(adummy) + 2
-        bdummy = LineInput(1)
-        cdummy = LineInput(1)
-        i = i + Len(bdummy) + 2 + Len(cdummy) + 2
+        ' headerLength counts the header bytes of the package: each line's length plus 2 for its
+        ' CRLF, at one byte per character. The 45-character first line adds 47.
+        headerLength = Len(headerLine1) + 2
+        headerLine2 = LineInput(1)
+        headerLine3 = LineInput(1)
+        headerLength = headerLength + Len(headerLine2) + 2 + Len(headerLine3) + 2
         For q = 1 To 29
             ' Each of the 29 entries takes three lines: file name, length in bytes, checksum text.
-            dn(q) = LineInput(1) : i = i + Len(dn(q)) + 2
-            flen(q) = CLng(LineInput(1)) : i = i + Len(flen(q).ToString()) + 2
-            md5(q) = LineInput(1) : i = i + Len(md5(q)) + 2
+            dn(q) = LineInput(1) : headerLength = headerLength + Len(dn(q)) + 2
+            flen(q) = CLng(LineInput(1)) : headerLength = headerLength + Len(flen(q).ToString()) + 2
+            md5(q) = LineInput(1) : headerLength = headerLength + Len(md5(q)) + 2
         Next
         FileClose(1)
         My.Computer.FileSystem.CreateDirectory(instDir)
         My.Computer.FileSystem.CreateDirectory(FileIO.SpecialDirectories.MyDocuments & "\Kaminfeuer Comprehensive Edition 5\Cache\")
         My.Computer.FileSystem.CreateDirectory(FileIO.SpecialDirectories.MyDocuments & "\Kaminfeuer Comprehensive Edition 5\Environments\")
-        Dim innr As Integer = 0
+        Dim retried As Integer = 0
 5:
         Err.Clear()
         FileOpen(1, FileIO.SpecialDirectories.MyDocuments & "\Kaminfeuer Comprehensive Edition 5\Cache\~write_test", OpenMode.Output)
@@ -436,7 +436,7 @@ Public Class Form1
         System.IO.File.SetAttributes(FileIO.SpecialDirectories.MyDocuments & "\Kaminfeuer Comprehensive Edition 5\Cache\~write_test", CType(0, IO.FileAttributes))
         My.Computer.FileSystem.DeleteFile(FileIO.SpecialDirectories.MyDocuments & "\Kaminfeuer Comprehensive Edition 5\Cache\~write_test")
         If Err.Number > 0 Then
-            If innr = 1 Then
+            If retried = 1 Then
                 If lang.Text = "1" Then
                     Dim bye3 = MsgBox("The problem still occurs. Setup will be closed now. Please check the settings of your anti-virus software and try again.", vbOKOnly + vbCritical, Me.Text)
                 Else
@@ -446,7 +446,7 @@ Public Class Form1
                 Me.Close()
                 Exit Sub
             End If
-            If innr = 0 Then
+            If retried = 0 Then
                 Dim bye2
                 If lang.Text = "1" Then
                     bye2 = MsgBox("Access to the ""Documents"" folder has been blocked. Does anti-virus software possibly prevent it? If yes, please grant access. Then select ""Ok"" to continue.", vbOKCancel + vbCritical, Me.Text)
@@ -458,18 +458,18 @@ Public Class Form1
                     Me.Close()
                     Exit Sub
                 End If
-                innr = 1
+                retried = 1
                 GoTo 5
             End If
         End If
-        ' dusemi = 1 marks the install as incomplete: SetupA.exe is not copied, no settings or
-        ' shortcuts are written, and the finish button only closes.
-        Dim dusemi As Integer = 0 ' Damit (hinter einem Virenscanner o.ä.) keine Dateien überspielt werden, die noch in der Benutzung sind.
+        ' installFailed = 1 marks the install as incomplete: SetupA.exe is not copied, no settings
+        ' or shortcuts are written, and the finish button only closes.
+        Dim installFailed As Integer = 0 ' Damit (hinter einem Virenscanner o.ä.) keine Dateien überspielt werden, die noch in der Benutzung sind.
         Dim fs = New System.IO.FileStream(My.Application.Info.DirectoryPath & "\Kaminfeuer5_package", IO.FileMode.Open)
-        ' Reading i bytes skips the whole header, so fs then stands at the first file's data. The
-        ' files follow back to back in list order, flen(q) bytes each.
-        Dim filebuffer(i) As Byte
-        fs.Read(filebuffer, 1, i)
+        ' Reading headerLength bytes skips the whole header, so fs then stands at the first file's
+        ' data. The files follow back to back in list order, flen(q) bytes each.
+        Dim filebuffer(headerLength) As Byte
+        fs.Read(filebuffer, 1, headerLength)
         For q = 1 To 29
             ' Entries with an empty name are skipped and none of their bytes are read.
             If Len(dn(q)) > 0 Then
@@ -484,16 +484,16 @@ Public Class Form1
                 fso.Close()
                 ' Under On Error Resume Next a failed create or write shows through
                 ' Err.Number, which was cleared at the start of this entry.
-                If Err.Number > 0 Then dusemi = 1
+                If Err.Number > 0 Then installFailed = 1
 10:
                 ' A file that is short, or gone so that FileLen fails, counts as failed too.
                 If FileLen(targetPath) <> flen(q) Then
-                    dusemi = 1
+                    installFailed = 1
                 End If
             End If
         Next
         fs.Close()
-        If dusemi = 0 Then
+        If installFailed = 0 Then
             My.Computer.FileSystem.CopyFile(My.Application.Info.DirectoryPath & "\SetupA.exe", instDir & "SetupA.exe", True)
             My.Computer.FileSystem.CopyFile(My.Application.Info.DirectoryPath & "\SetupA.exe.manifest", instDir & "SetupA.exe.manifest", True)
         End If
@@ -516,25 +516,25 @@ Public Class Form1
         Label3.Visible = False
         ProgressBar1.Visible = False
         If lang.Text = "1" Then
-            If dusemi = 1 Then
+            If installFailed = 1 Then
                 Label5.Text = "The installation of ""Kaminfeuer Comprehensive Edition 5"" could not be completed."
                 Button2.Text = "Close"
             Else
                 Label5.Text = "The installation of ""Kaminfeuer Comprehensive Edition 5"" was successfully completed."
             End If
-        ElseIf dusemi = 1 Then
+        ElseIf installFailed = 1 Then
             Label5.Text = "Die Installation von ""Kaminfeuer Comprehensive Edition 5"" konnte nicht abgeschlossen werden."
             Button2.Text = "Schließen"
         Else
             Label5.Text = "Die Installation von ""Kaminfeuer Comprehensive Edition 5"" wurde erfolgreich abgeschlossen."
         End If
-        If showV54news = 1 And dusemi = 0 Then
+        If showV54news = 1 And installFailed = 0 Then
             DeleteSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Last_Data")
             Form3.ShowDialog()
         End If
         Button1.Enabled = False
         Button2.Enabled = True
-        If dusemi = 1 Then
+        If installFailed = 1 Then
         Else
             Dim docName As String
             Dim wshShell, desktopLink, docLink
@@ -671,7 +671,7 @@ Public Class Form1
         End If
         If notSupportedCountry = 1 Then SaveSetting("Kaminfeuer Comprehensive Edition 5", "Boot", "Confirmed_not_USA_or_Canada", 1)
         readyToQuit = 1
-        If dusemi = 1 Then
+        If installFailed = 1 Then
             If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", 1) = 0 Then
             Else
                 Beep()
