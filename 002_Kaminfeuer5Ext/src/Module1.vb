@@ -367,10 +367,10 @@ kceo_opener20: Loop
 
                 If LCase(Command()) = "/weathergen" Then
                     haltTmr = (DateTime.UtcNow - New DateTime(2018, 1, 1, 0, 0, 0)).TotalSeconds
-                    Dim command As Integer = -99
+                    Dim matchedMinute As Integer = -99
                     Dim counter As Integer = 0
                     Dim nowsec As Integer = 0
-                    Dim nowexcit As Integer = -99
+                    Dim gustSeconds As Integer = -99
 
 30:
                     ' The change flag is cleared on every (re)start, so one change causes exactly
@@ -383,7 +383,7 @@ kceo_opener20: Loop
                         player4.Load()
                         player4.Play()
                         player4.Stop()
-                        nowexcit = -99
+                        gustSeconds = -99
                     End If
                     If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) = 2 Then
                         ' The "Wintergarten" individual setting replaces the background loop with
@@ -397,7 +397,7 @@ kceo_opener20: Loop
                             player5.Load()
                             player5.PlayLooping()
                         End If
-                        nowexcit = -99
+                        gustSeconds = -99
                     End If
                     If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) = 3 Then
                         If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Individuell", "") = "Wintergarten" Then
@@ -409,7 +409,7 @@ kceo_opener20: Loop
                             player5.Load()
                             player5.PlayLooping()
                         End If
-                        nowexcit = -99
+                        gustSeconds = -99
                     End If
 
                     ' Mode 4 depends on W_Break. 0 loops s0005, 1 plays s0007 once and starts the
@@ -419,7 +419,7 @@ kceo_opener20: Loop
                             Dim player7 As New SoundPlayer(CurrentPath & "s0005")
                             player7.Load()
                             player7.PlayLooping()
-                            nowexcit = -99
+                            gustSeconds = -99
                         End If
                     End If
                     If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "W_Break", CStr(0)) = 1 Then
@@ -427,7 +427,7 @@ kceo_opener20: Loop
                             Dim player6 As New SoundPlayer(WorkDir & "App\s0007")
                             player6.Load()
                             player6.Play()
-                            nowexcit = 0
+                            gustSeconds = 0
                         End If
                     End If
                     If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "W_Break", CStr(0)) = 2 Then
@@ -447,14 +447,14 @@ kceo_opener20: Loop
                         If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Quit_ext", CStr(0)) = 1 Then Exit Do
                         ' After a heartbeat match, the rest of that minute is skipped. Otherwise
                         ' the body runs once per new second.
-                        If command = Now.Minute Then GoTo weathergen40
+                        If matchedMinute = Now.Minute Then GoTo weathergen40
                         If nowsec = Now.Second Then GoTo weathergen40
 
                         ' The stamp is hour and minute joined without padding, so 9:05 gives "95".
                         ' It matches only if the main program writes the same form.
                         If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "ExecTimeStamp") = Now.Hour.ToString & Now.Minute.ToString Then
                             counter = 0
-                            command = Now.Minute
+                            matchedMinute = Now.Minute
                         Else
                             counter = counter + 1
                             ' More than 30 counted seconds without a matching stamp means the main
@@ -467,18 +467,18 @@ kceo_opener20: Loop
                         End If
                         nowsec = Now.Second
 
-                        ' nowexcit counts seconds after s0007 started. At 29 it fires once and
+                        ' gustSeconds counts seconds after s0007 started. At 29 it fires once and
                         ' returns to -99. If the mode is no longer 4 by then, it counts on and
                         ' never fires.
-                        If nowexcit >= 0 Then
-                            nowexcit = nowexcit + 1
-                            If nowexcit = 29 Then
+                        If gustSeconds >= 0 Then
+                            gustSeconds = gustSeconds + 1
+                            If gustSeconds = 29 Then
                                 If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) = 4 Then
                                     Dim player6 As New SoundPlayer(WorkDir & "App\s0007")
                                     player6.Load()
                                     player6.Play()
                                     player6.Stop()
-                                    nowexcit = -99
+                                    gustSeconds = -99
                                 End If
                             End If
                         End If
