@@ -247,7 +247,7 @@ jump30:
                     If rnd1 = 12 Then t1 = "t0013"
                     If rnd1 = 13 Then t1 = "t0014"
 
-                    Dim player As New System.Media.SoundPlayer
+                    Dim player As SoundPlayer
                     ' Clips 8 to 14 come from the data folder's App subfolder, and clips 1 to 7
                     ' come from the program folder.
                     If t1 = "t0008" Or t1 = "t0009" Or t1 = "t0010" Or t1 = "t0011" Or t1 = "t0012" Or t1 = "t0013" Or t1 = "t0014" Then
@@ -298,7 +298,7 @@ thunder20: Loop
                     If rnd1 = 4 Then t1 = "w0005"
                     If rnd1 = 5 Then t1 = "w0006"
                     If rnd1 = 6 Then t1 = "w0007"
-                    Dim player As New System.Media.SoundPlayer
+                    Dim player As SoundPlayer
                     If t1 = "w0004" Or t1 = "w0005" Or t1 = "w0006" Or t1 = "w0007" Then
                         player = New SoundPlayer(WorkDir & "App\" & t1)
                     Else
@@ -538,7 +538,6 @@ menusnd30: Loop
 
                 If LCase(Command()) = "/menusnd2" Then
                     If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) > 0 Then
-                        Dim checkmillisec2 As Double = (DateTime.UtcNow - New DateTime(2018, 1, 1, 0, 0, 0)).TotalMilliseconds
                         Dim player2 As New SoundPlayer(CurrentPath & "m0004")
                         player2.Load()
                         player2.Play()
@@ -559,7 +558,6 @@ menusnd2_30: Loop
 
                 If LCase(Command()) = "/wpsnd" Then
                     If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) > 0 Then
-                        Dim checkmillisec_wp As Double = (DateTime.UtcNow - New DateTime(2018, 1, 1, 0, 0, 0)).TotalMilliseconds
                         Dim player_w As New SoundPlayer(CurrentPath & "m0005")
                         player_w.Load()
                         player_w.Play()

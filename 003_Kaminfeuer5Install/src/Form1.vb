@@ -161,9 +161,9 @@ Public Class Form1
         If Strings.Left(My.Computer.Info.OSVersion, 3) = "6.0" Then unsupportedOS = 1
         If unsupportedOS = 1 Then
             If lang.Text = "1" Then
-                Dim bye = MsgBox("""Kaminfeuer Comprehensive Edition 5"" cannot run on this operating system. Microsoft Windows 10/ 8.x or 7 (SP1) is required.", vbOKOnly + vbCritical, "Kaminfeuer Comprehensive Edition 5")
+                MsgBox("""Kaminfeuer Comprehensive Edition 5"" cannot run on this operating system. Microsoft Windows 10/ 8.x or 7 (SP1) is required.", vbOKOnly + vbCritical, "Kaminfeuer Comprehensive Edition 5")
             Else
-                Dim bye = MsgBox("""Kaminfeuer Comprehensive Edition 5"" ist auf diesem Betriebssystem nicht lauffähig. Sie benötigen Microsoft Windows 10/ 8.x oder 7 (SP1).", vbOKOnly + vbCritical, "Kaminfeuer Comprehensive Edition 5")
+                MsgBox("""Kaminfeuer Comprehensive Edition 5"" ist auf diesem Betriebssystem nicht lauffähig. Sie benötigen Microsoft Windows 10/ 8.x oder 7 (SP1).", vbOKOnly + vbCritical, "Kaminfeuer Comprehensive Edition 5")
                 Dim bye4 = MsgBox("Ältere Versionen aus der ""Kaminfeuer""-Reihe unterstützen dieses Betriebssystem möglicherweise. Möchten Sie jetzt zur Produktseite weitergeleitet werden?", vbYesNo + vbQuestion, "Kaminfeuer Comprehensive Edition 5")
                 If bye4 = vbYes Then Shell("explorer.exe ""https://www.vendor.example/kaminfeuer/weitere_kaminfeuer_produkte.php""", vbNormalFocus, False)
             End If
@@ -175,9 +175,9 @@ Public Class Form1
         If System.IO.File.Exists(FileIO.SpecialDirectories.MyDocuments & "\Kaminfeuer Comprehensive Edition 6\App\Kaminfeuer6.exe") = True Then
             Me.Cursor = Cursors.Arrow
             If lang.Text = "1" Then
-                Dim bye = MsgBox("Version 6 is already installed. You need to uninstall it first to continue.", vbOKOnly + vbCritical, Me.Text)
+                MsgBox("Version 6 is already installed. You need to uninstall it first to continue.", vbOKOnly + vbCritical, Me.Text)
             Else
-                Dim bye = MsgBox("Es ist bereits Version 6 installiert. Deinstallieren Sie diese zuerst, um fortfahren zu können.", vbOKOnly + vbCritical, Me.Text)
+                MsgBox("Es ist bereits Version 6 installiert. Deinstallieren Sie diese zuerst, um fortfahren zu können.", vbOKOnly + vbCritical, Me.Text)
             End If
             Me.Opacity = 0.0
             readyToQuit = 1
@@ -226,9 +226,9 @@ Public Class Form1
         FileClose(1)
         If headerLine1 <> "#Kaminfeuer Comprehensive Edition 5 - Package" Then
             If lang.Text = "1" Then
-                Dim cries = MsgBox("The installation package is damaged. Setup will be aborted.", vbOKOnly + vbCritical, Me.Text)
+                MsgBox("The installation package is damaged. Setup will be aborted.", vbOKOnly + vbCritical, Me.Text)
             Else
-                Dim cries = MsgBox("Das Installationspaket ist beschädigt. Setup wird abgebrochen.", vbOKOnly + vbCritical, Me.Text)
+                MsgBox("Das Installationspaket ist beschädigt. Setup wird abgebrochen.", vbOKOnly + vbCritical, Me.Text)
             End If
             Me.Opacity = 0.0
             readyToQuit = 1
@@ -327,9 +327,9 @@ Public Class Form1
             ' as damaged.
             If zuwachs < 17000 Then
                 If lang.Text = "1" Then
-                    Dim bye7 = MsgBox("The installation package is damaged. Setup will be aborted.", vbOKOnly + vbCritical, Me.Text)
+                    MsgBox("The installation package is damaged. Setup will be aborted.", vbOKOnly + vbCritical, Me.Text)
                 Else
-                    Dim bye7 = MsgBox("Das Installationspaket ist beschädigt. Setup wird abgebrochen.", vbOKOnly + vbCritical, Me.Text)
+                    MsgBox("Das Installationspaket ist beschädigt. Setup wird abgebrochen.", vbOKOnly + vbCritical, Me.Text)
                 End If
                 readyToQuit = 1
                 Application.Exit()
@@ -401,9 +401,9 @@ Public Class Form1
             FileClose(1)
             Me.Cursor = Cursors.Arrow
             If lang.Text = "1" Then
-                Dim cries = MsgBox("The installation package is damaged. Setup will be aborted.", vbOKOnly + vbCritical, Me.Text)
+                MsgBox("The installation package is damaged. Setup will be aborted.", vbOKOnly + vbCritical, Me.Text)
             Else
-                Dim cries = MsgBox("Das Installationspaket ist beschädigt. Setup wird abgebrochen.", vbOKOnly + vbCritical, Me.Text)
+                MsgBox("Das Installationspaket ist beschädigt. Setup wird abgebrochen.", vbOKOnly + vbCritical, Me.Text)
             End If
             Me.Opacity = 0.0
             readyToQuit = 1
@@ -438,9 +438,9 @@ Public Class Form1
         If Err.Number > 0 Then
             If retried = 1 Then
                 If lang.Text = "1" Then
-                    Dim bye3 = MsgBox("The problem still occurs. Setup will be closed now. Please check the settings of your anti-virus software and try again.", vbOKOnly + vbCritical, Me.Text)
+                    MsgBox("The problem still occurs. Setup will be closed now. Please check the settings of your anti-virus software and try again.", vbOKOnly + vbCritical, Me.Text)
                 Else
-                    Dim bye3 = MsgBox("Das Problem besteht weiterhin. Setup wird jetzt beendet. Bitte prüfen Sie die Einstellungen Ihrer Anti-Virus-Software und versuchen Sie es erneut.", vbOKOnly + vbCritical, Me.Text)
+                    MsgBox("Das Problem besteht weiterhin. Setup wird jetzt beendet. Bitte prüfen Sie die Einstellungen Ihrer Anti-Virus-Software und versuchen Sie es erneut.", vbOKOnly + vbCritical, Me.Text)
                 End If
                 readyToQuit = 1
                 Me.Close()
