@@ -167,7 +167,7 @@ jump10:
                     My.Computer.Network.DownloadFile(url, My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\Kaminfeuer Comprehensive Edition 5\Cache\~rssfeedr.tmp", "", "", False, 15000, True)
                     ' News_Wait is set only after the download step, and the URL is then removed
                     ' so a second call does not fetch it again.
-                    SaveSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "News_Wait", CStr(1))
+                    SaveSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "News_Wait", "1")
                     DeleteSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "News_URL")
                 End If
 
@@ -197,7 +197,7 @@ jump20:
                     ' Same flow as /get_robots, but the result goes to a different cache file
                     ' name.
                     My.Computer.Network.DownloadFile(url, My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\Kaminfeuer Comprehensive Edition 5\Cache\~rssfeed.tmp", "", "", False, 15000, True)
-                    SaveSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "News_Wait", CStr(1))
+                    SaveSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "News_Wait", "1")
                     DeleteSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "News_URL")
                 End If
 jump30:
@@ -270,7 +270,7 @@ jump30:
                         Application.DoEvents()
                         ' With dontstopthunder=1, Quit_ext is ignored and the clip always plays
                         ' its full time. Jumping to label 35 skips the remaining sound blocks.
-                        If dontstopthunder = 0 And GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Quit_ext", CStr(0)) = 1 Then GoTo 35
+                        If dontstopthunder = 0 And GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Quit_ext", "0") = 1 Then GoTo 35
                         checksec2 = checksec2 + 1
                         If checksec2 > 25 Then
                             Exit Do
@@ -281,7 +281,7 @@ thunder20: Loop
 
                 If LCase(Command()) = "/windshear" Then
                     ' In weather mode 4 with W_Break above 0, no wind is played at all.
-                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) = 4 AndAlso GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "W_Break", CStr(0)) > 0 Then GoTo windshear10
+                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") = 4 AndAlso GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "W_Break", "0") > 0 Then GoTo windshear10
                     Randomize(Now.Millisecond)
                     Dim t1 As String = ""
                     ' 0 to 2 selects w0001 to w0003. When w0004 exists, 0 to 6 selects up to
@@ -312,7 +312,7 @@ thunder20: Loop
                         If checksec = Now.Second Then GoTo windshear20
                         checksec = Now.Second
                         Application.DoEvents()
-                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Quit_ext", CStr(0)) = 1 Then GoTo 35
+                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Quit_ext", "0") = 1 Then GoTo 35
                         checksec2 = checksec2 + 1
                         ' About 9 seconds of playback time.
                         If checksec2 > 8 Then
@@ -334,7 +334,7 @@ windshear10:
                         If checksec = Now.Second Then GoTo additnlsnd20
                         checksec = Now.Second
                         Application.DoEvents()
-                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Quit_ext", CStr(0)) = 1 Then GoTo 35
+                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Quit_ext", "0") = 1 Then GoTo 35
                         checksec2 = checksec2 + 1
                         ' About 61 seconds of playback time.
                         If checksec2 > 60 Then
@@ -355,7 +355,7 @@ additnlsnd20: Loop
                         If checksec = Now.Second Then GoTo kceo_opener20
                         checksec = Now.Second
                         Application.DoEvents()
-                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Quit_ext", CStr(0)) = 1 Then GoTo 35
+                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Quit_ext", "0") = 1 Then GoTo 35
                         checksec2 = checksec2 + 1
                         ' About 21 seconds of playback time.
                         If checksec2 > 20 Then
@@ -378,14 +378,14 @@ kceo_opener20: Loop
                     DeleteSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Weather_changed")
                     ' Modes below 2 and mode 5 start and at once stop s0004, so these modes end up
                     ' without background sound, and no gust countdown runs.
-                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) < 2 Or GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) = 5 Then
+                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") < 2 Or GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") = 5 Then
                         Dim player4 As New SoundPlayer(CurrentPath & "s0004")
                         player4.Load()
                         player4.Play()
                         player4.Stop()
                         gustSeconds = -99
                     End If
-                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) = 2 Then
+                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") = 2 Then
                         ' The "Wintergarten" individual setting replaces the background loop with
                         ' the environment clip a0002.
                         If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Individuell", "") = "Wintergarten" Then
@@ -399,7 +399,7 @@ kceo_opener20: Loop
                         End If
                         gustSeconds = -99
                     End If
-                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) = 3 Then
+                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") = 3 Then
                         If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Individuell", "") = "Wintergarten" Then
                             Dim player5 As New SoundPlayer(WorkDir & "Environments\a0002")
                             player5.Load()
@@ -414,24 +414,24 @@ kceo_opener20: Loop
 
                     ' Mode 4 depends on W_Break. 0 loops s0005, 1 plays s0007 once and starts the
                     ' countdown at 0, and 2 plays s0008.
-                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "W_Break", CStr(0)) = 0 Then
-                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) = 4 Then
+                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "W_Break", "0") = 0 Then
+                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") = 4 Then
                             Dim player7 As New SoundPlayer(CurrentPath & "s0005")
                             player7.Load()
                             player7.PlayLooping()
                             gustSeconds = -99
                         End If
                     End If
-                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "W_Break", CStr(0)) = 1 Then
-                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) = 4 Then
+                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "W_Break", "0") = 1 Then
+                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") = 4 Then
                             Dim player6 As New SoundPlayer(WorkDir & "App\s0007")
                             player6.Load()
                             player6.Play()
                             gustSeconds = 0
                         End If
                     End If
-                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "W_Break", CStr(0)) = 2 Then
-                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) = 4 Then
+                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "W_Break", "0") = 2 Then
+                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") = 4 Then
                             Dim player6 As New SoundPlayer(WorkDir & "App\s0008")
                             player6.Load()
                             player6.Play()
@@ -443,8 +443,8 @@ kceo_opener20: Loop
 
                     Do
                         ' A weather change restarts the sound setup from label 30.
-                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Weather_changed", CStr(0)) = 1 Then GoTo 30
-                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Quit_ext", CStr(0)) = 1 Then Exit Do
+                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Weather_changed", "0") = 1 Then GoTo 30
+                        If GetSetting("Kaminfeuer Comprehensive Edition 5", "Temporary", "Quit_ext", "0") = 1 Then Exit Do
                         ' After a heartbeat match, the rest of that minute is skipped. Otherwise
                         ' the body runs once per new second.
                         If matchedMinute = Now.Minute Then GoTo weathergen40
@@ -473,7 +473,7 @@ kceo_opener20: Loop
                         If gustSeconds >= 0 Then
                             gustSeconds = gustSeconds + 1
                             If gustSeconds = 29 Then
-                                If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) = 4 Then
+                                If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") = 4 Then
                                     Dim player6 As New SoundPlayer(WorkDir & "App\s0007")
                                     player6.Load()
                                     player6.Play()
@@ -509,7 +509,7 @@ weathergen40:
 35:
                 If LCase(Command()) = "/menusnd" Then
                     ' Menu sounds only play when the weather setting is above 0.
-                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) > 0 Then
+                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") > 0 Then
                         Dim checkmillisec As Double = (DateTime.UtcNow - New DateTime(2018, 1, 1, 0, 0, 0)).TotalMilliseconds
                         Dim player As New SoundPlayer(CurrentPath & "m0001")
                         player.Load()
@@ -537,7 +537,7 @@ menusnd30: Loop
                 End If
 
                 If LCase(Command()) = "/menusnd2" Then
-                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) > 0 Then
+                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") > 0 Then
                         Dim player2 As New SoundPlayer(CurrentPath & "m0004")
                         player2.Load()
                         player2.Play()
@@ -557,7 +557,7 @@ menusnd2_30: Loop
                 End If
 
                 If LCase(Command()) = "/wpsnd" Then
-                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) > 0 Then
+                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") > 0 Then
                         Dim player_w As New SoundPlayer(CurrentPath & "m0005")
                         player_w.Load()
                         player_w.Play()
@@ -577,7 +577,7 @@ menusndw_30: Loop
                 End If
 
                 If LCase(Command()) = "/go_online" Then
-                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) > 0 Then
+                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") > 0 Then
                         Dim checkmillisec As Double = (DateTime.UtcNow - New DateTime(2018, 1, 1, 0, 0, 0)).TotalMilliseconds
                         Dim player As New SoundPlayer(CurrentPath & "m0002")
                         player.Load()
@@ -604,7 +604,7 @@ goonline40: Loop
                 End If
 
                 If LCase(Command()) = "/leave_online" Then
-                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", CStr(1)) > 0 Then
+                    If GetSetting("Kaminfeuer Comprehensive Edition 5", "Settings", "Weather", "1") > 0 Then
                         Dim checkmillisec As Double = (DateTime.UtcNow - New DateTime(2018, 1, 1, 0, 0, 0)).TotalMilliseconds
                         Dim player As New SoundPlayer(CurrentPath & "m0003")
                         player.Load()
