@@ -78,7 +78,7 @@ Public Class Form1
     ''' <summary>
     ''' Closing goes through without asking once readyToQuit or laterX is set. Otherwise it is
     ''' refused after unpacking and needs a confirmation before it. Timer1 is paused during the
-    ''' question so unpacking cannot start underneath it; 7 is vbNo.
+    ''' question so unpacking cannot start underneath it.
     ''' </summary>
     Private Sub Form1_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         On Error Resume Next
@@ -97,7 +97,7 @@ Public Class Form1
         Else
             bye = MsgBox("Möchten Sie die Installation wirklich abbrechen?", vbYesNo + vbQuestion, Me.Text)
         End If
-        If bye = 7 Then
+        If bye = vbNo Then
             e.Cancel = True
             If timerWasEnabled = 1 Then Timer1.Enabled = True
             Exit Sub
@@ -502,9 +502,8 @@ Public Class Form1
             PrintLine(19, pats)
             FileClose(19)
         End If
-        ' 200 is the bar's Maximum. From here FormClosing refuses to close until readyToQuit is
-        ' set further down.
-        ProgressBar1.Value = 200
+        ' From here FormClosing refuses to close until readyToQuit is set further down.
+        ProgressBar1.Value = ProgressBar1.Maximum
         My.Application.DoEvents()
         ' Holds the full bar for Timer2's interval (1750 ms) while messages are still processed;
         ' Timer2_Tick ends the wait by disabling itself.
