@@ -86,7 +86,6 @@ Module Module1
                 End If
             Next
 
-10:
             ' Without a Downloads folder there is nothing to watch, so the helper exits.
             If Not Directory.Exists(docPath & "Downloads\") Then
                 Application.Exit()
@@ -276,7 +275,6 @@ jump30:
                             Exit Do
                         End If
 thunder20: Loop
-20:
                 End If
 
                 If LCase(Command()) = "/windshear" Then
@@ -320,7 +318,6 @@ thunder20: Loop
                         End If
 windshear20: Loop
 windshear10:
-25:
                 End If
 
                 If LCase(Command()) = "/addtnlsnd" Then
@@ -341,7 +338,6 @@ windshear10:
                             Exit Do
                         End If
 additnlsnd20: Loop
-28:
                 End If
 
                 If LCase(Command()) = "/kceo_opener" Then
@@ -362,7 +358,6 @@ additnlsnd20: Loop
                             Exit Do
                         End If
 kceo_opener20: Loop
-29:
                 End If
 
                 If LCase(Command()) = "/weathergen" Then
@@ -532,7 +527,6 @@ menusnd20:
                                 Exit Do
                             End If
 menusnd30: Loop
-45:
                     End If
                 End If
 
@@ -552,7 +546,6 @@ menusnd30: Loop
                                 Exit Do
                             End If
 menusnd2_30: Loop
-47:
                     End If
                 End If
 
@@ -572,7 +565,6 @@ menusnd2_30: Loop
                                 Exit Do
                             End If
 menusndw_30: Loop
-49:
                     End If
                 End If
 
@@ -599,7 +591,6 @@ goonline30:
                                 Exit Do
                             End If
 goonline40: Loop
-55:
                     End If
                 End If
 
@@ -626,7 +617,6 @@ loonline30:
                                 Exit Do
                             End If
 loonline40: Loop
-65:
                     End If
                 End If
 

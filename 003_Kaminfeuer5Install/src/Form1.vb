@@ -307,7 +307,6 @@ Public Class Form1
                     Me.Cursor = Cursors.Arrow
                 End If
             End If
-10:
             Application.Exit()
         ElseIf Step1.Visible = True And CheckBox1.Checked = True Then
             Button1.Enabled = False
@@ -485,7 +484,6 @@ Public Class Form1
                 ' Under On Error Resume Next a failed create or write shows through
                 ' Err.Number, which was cleared at the start of this entry.
                 If Err.Number > 0 Then installFailed = 1
-10:
                 ' A file that is short, or gone so that FileLen fails, counts as failed too.
                 If FileLen(targetPath) <> flen(q) Then
                     installFailed = 1
