@@ -204,18 +204,18 @@ jump30:
                 If LCase(Command()) = "/thunder" Then
                     Dim dontstopthunder As Integer = 0
                     Dim poslen As Integer = 0
-                    Dim changeit As String
+                    Dim optionLine As String
                     ' If the options file is missing, FileLen fails, poslen stays 0 and the file
                     ' is skipped.
                     poslen = FileLen(My.Application.Info.DirectoryPath & "\Kaminfeuer5.additional")
                     If poslen > 0 Then
                         FileOpen(1, My.Application.Info.DirectoryPath & "\Kaminfeuer5.additional", OpenMode.Input)
                         Do Until EOF(1)
-                            changeit = LineInput(1)
+                            optionLine = LineInput(1)
                             ' Spaces are removed and case is ignored, so "DontStopThunder = 1"
                             ' also matches.
-                            changeit = changeit.Replace(" ", "")
-                            If LCase(changeit) = "dontstopthunder=1" Then
+                            optionLine = optionLine.Replace(" ", "")
+                            If LCase(optionLine) = "dontstopthunder=1" Then
                                 dontstopthunder = 1
                             End If
                         Loop
